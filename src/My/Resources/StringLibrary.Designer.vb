@@ -49,6 +49,36 @@ Namespace My.Resources
             End Set
         End Property
         
+        Public Shared ReadOnly Property strBookmarks() As String
+            Get
+                Return ResourceManager.GetString("strBookmarks", resourceCulture)
+            End Get
+        End Property
+        
+        Public Shared ReadOnly Property strBookmarksTooltip() As String
+            Get
+                Return ResourceManager.GetString("strBookmarksTooltip", resourceCulture)
+            End Get
+        End Property
+        
+        Public Shared ReadOnly Property strDTExportComming() As String
+            Get
+                Return ResourceManager.GetString("strDTExportComming", resourceCulture)
+            End Get
+        End Property
+        
+        Public Shared ReadOnly Property strDTInfos() As String
+            Get
+                Return ResourceManager.GetString("strDTInfos", resourceCulture)
+            End Get
+        End Property
+        
+        Public Shared ReadOnly Property strDTTools() As String
+            Get
+                Return ResourceManager.GetString("strDTTools", resourceCulture)
+            End Get
+        End Property
+        
         Public Shared ReadOnly Property strIdentifyFieldname() As String
             Get
                 Return ResourceManager.GetString("strIdentifyFieldname", resourceCulture)
@@ -118,6 +148,18 @@ Namespace My.Resources
         Public Shared ReadOnly Property strLoadProject() As String
             Get
                 Return ResourceManager.GetString("strLoadProject", resourceCulture)
+            End Get
+        End Property
+        
+        Public Shared ReadOnly Property strMapInfosCoords() As String
+            Get
+                Return ResourceManager.GetString("strMapInfosCoords", resourceCulture)
+            End Get
+        End Property
+        
+        Public Shared ReadOnly Property strMeasure() As String
+            Get
+                Return ResourceManager.GetString("strMeasure", resourceCulture)
             End Get
         End Property
         
