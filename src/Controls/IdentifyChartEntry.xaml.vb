@@ -102,7 +102,7 @@ Partial Public Class IdentifyChartEntry
         _objFLayer.FlashElement(_strRecID)
     End Sub
 
-	Private Sub Expander_MouseLeftButtonUp(ByVal sender As Object, ByVal e As Input.MouseButtonEventArgs)
+	Public Sub Expander_MouseLeftButtonUp(ByVal sender As Object, ByVal e As Input.MouseButtonEventArgs)
 		_objFLayer.FlashElement(_strRecID)
 	End Sub
 End Class

@@ -113,7 +113,7 @@ Partial Public Class IdentifyTabEntry
         _objFLayer.FlashElement(_strRecID)
     End Sub
 
-	Private Sub Expander_MouseLeftButtonUp(ByVal sender As Object, ByVal e As Input.MouseButtonEventArgs)
+	Public Sub Expander_MouseLeftButtonUp(ByVal sender As Object, ByVal e As Input.MouseButtonEventArgs)
 		_objFLayer.FlashElement(_strRecID)
 	End Sub
 End Class

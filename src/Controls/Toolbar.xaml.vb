@@ -65,7 +65,7 @@ Namespace Controls
         End Sub
 
         Private Sub btnCoord_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
-
+            ChangeButtons(CType(sender, ToggleButton))
         End Sub
 
         Private Sub btnMeasure_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)

@@ -220,9 +220,13 @@ Namespace System.Windows
 
     Public Class ResourceDictionary
         Inherits Dictionary(Of Object, Object)
+        ''' <summary>A style without a key is keyed by its target type.</summary>
+        Public Shadows Sub Add(ByVal key As Object, ByVal value As Object)
+            MyBase.Add(If(key, DirectCast(value, Style).TargetType), value)
+        End Sub
     End Class
 
-    <ContentProperty("Setters"), DictionaryKeyProperty("TargetType")>
+    <ContentProperty("Setters")>
     Public Class Style
         Public Property TargetType As String
         Public ReadOnly Property Setters As New List(Of Setter)
