@@ -71,9 +71,11 @@ Public Class Map
         Extent = FullExtent
     End Sub
 
-    ''' <summary>The map coordinate under a pixel; y grows upwards on the map.</summary>
+    ''' <summary>The map coordinate under a pixel, from the top left corner at the extent's
+    ''' width per pixel both ways; y grows upwards on the map.</summary>
     Public Function ScreenToMap(ByVal pixel As Point) As Point
-        Return New Point(_objExtent.X + pixel.X / ActualWidth * _objExtent.Width, _objExtent.Bottom - pixel.Y / ActualHeight * _objExtent.Height)
+        Dim resolution = _objExtent.Width / ActualWidth
+        Return New Point(_objExtent.X + pixel.X * resolution, _objExtent.Bottom - pixel.Y * resolution)
     End Function
 End Class
 

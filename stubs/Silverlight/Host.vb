@@ -89,10 +89,13 @@ Namespace System.Windows
             If TakesInput(e) Then Deliver(Sub() e.OnMouseMove(New MouseEventArgs(New Point(x, y))))
         End Sub
 
-        ''' <summary>Types the text into a text box one character at a time, each with its KeyUp.</summary>
+        ''' <summary>Types the text over the text box's whole text one character at a time, each
+        ''' with its KeyUp.</summary>
         Public Sub Type(ByVal element As Object, ByVal text As String)
             Dim box = DirectCast(Target(element), TextBox)
             If Not TakesInput(box) Then Return
+            box.Text = ""
+            box.SelectionStart = 0
             For Each ch In text
                 Deliver(Sub()
                             box.Text = box.Text.Insert(box.SelectionStart, ch)
