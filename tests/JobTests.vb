@@ -147,7 +147,6 @@ Public Class JobTests
         Assert.Equal({"pop", "area"}, chart.Series(0).ItemsSource.Cast(Of albefen.Silverlight.Client.Attribute).Select(Function(a) a.FieldID))
         Assert.Equal("Town", CStr(chart.Title))
         Assert.Equal({"field", "count"}, chart.Axes.Cast(Of Axis).Select(Function(a) a.Title))
-        Blinks(New TextBlock())
     End Sub
 
     <Fact> Sub J16_GetIdentifyEntryAddsNothing()

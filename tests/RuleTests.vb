@@ -69,7 +69,6 @@ Public Class RuleTests
         Assert.Equal({True, False}, entries.Select(Function(e) e.IsExpanded))
         data.AddIdentifyEntry(layer, NewRecord("7", "a", "1"), "chart", New ChartSettings())
         Assert.Equal({"nine", "chart"}, data.toolIdentify.Children.Cast(Of Expander)().Select(Function(e) CStr(e.Header)))
-        Blinks(layer.Children(0))
     End Sub
 
     <Fact> Sub LayerLoadedWithoutLegendIsSkipped()

@@ -133,7 +133,7 @@ Public Class Layer
     Private Sub Blink(ByVal element As UIElement, ByVal original As Visibility, ByVal steps As Integer)
         If steps = 0 Then Return
         Dispatcher.BeginInvoke(Sub()
-                                   element.Visibility = If(steps Mod 2 = 0, 1 - original, original)
+                                   element.Visibility = If(steps Mod 2 = 1, original, If(original = Visibility.Visible, Visibility.Collapsed, Visibility.Visible))
                                    Blink(element, original, steps - 1)
                                End Sub)
     End Sub
