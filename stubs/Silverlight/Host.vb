@@ -47,17 +47,18 @@ Namespace System.Windows
             Return Root.FindName(name)
         End Function
 
-        ''' <summary>Runs the input; an exception escaping it goes to UnhandledException. Then the
-        ''' dispatcher queue runs and the size pass.</summary>
+        ''' <summary>Runs the input, then the size pass; an exception escaping either goes to
+        ''' UnhandledException. Then the dispatcher queue runs.</summary>
         Public Sub Deliver(ByVal input As Action)
-            Try
-                input()
-            Catch ex As Exception
-                Application.OnUnhandledException(ex)
-            End Try
+            For Each part In New Action() {input, Sub() If Root IsNot Nothing Then Root.UpdateSize(_dblWidth, _dblHeight)}
+                Try
+                    part()
+                Catch ex As Exception
+                    Application.OnUnhandledException(ex)
+                End Try
+            Next
             Do While Deployment.Current.Dispatcher.RunOnce()
             Loop
-            If Root IsNot Nothing Then Root.UpdateSize(_dblWidth, _dblHeight)
         End Sub
 
         ''' <summary>The element itself, or the one of that name.</summary>

@@ -68,6 +68,7 @@ Namespace System.Windows.Controls
                 Return _intSelectedIndex
             End Get
             Set(ByVal value As Integer)
+                If value = _intSelectedIndex Then Return
                 _intSelectedIndex = value
                 _SelectedItem = If(value < 0, Nothing, ItemsSource.Cast(Of Object)().ElementAt(value))
                 RaiseEvent SelectionChanged(Me, New SelectionChangedEventArgs())
