@@ -64,19 +64,19 @@ Namespace System.Windows.Controls
         Public ReadOnly Property RowDefinitions As New List(Of RowDefinition)
         Public ReadOnly Property ColumnDefinitions As New List(Of ColumnDefinition)
         Public Shared Function GetRow(ByVal element As UIElement) As Integer
-            Return element.Attached("Grid.Row")
+            Return element.GetAttached("Grid.Row")
         End Function
         Public Shared Sub SetRow(ByVal element As UIElement, ByVal value As Integer)
             element.Attached("Grid.Row") = value
         End Sub
         Public Shared Function GetColumn(ByVal element As UIElement) As Integer
-            Return element.Attached("Grid.Column")
+            Return element.GetAttached("Grid.Column")
         End Function
         Public Shared Sub SetColumn(ByVal element As UIElement, ByVal value As Integer)
             element.Attached("Grid.Column") = value
         End Sub
         Public Shared Function GetRowSpan(ByVal element As UIElement) As Integer
-            Return element.Attached("Grid.RowSpan")
+            Return element.GetAttached("Grid.RowSpan")
         End Function
         Public Shared Sub SetRowSpan(ByVal element As UIElement, ByVal value As Integer)
             element.Attached("Grid.RowSpan") = value
@@ -85,9 +85,7 @@ Namespace System.Windows.Controls
 
     Public Class ToolTipService
         Public Shared Function GetToolTip(ByVal element As DependencyObject) As Object
-            Dim value As Object = Nothing
-            element.Attached.TryGetValue("ToolTip", value)
-            Return value
+            Return element.GetAttached("ToolTip")
         End Function
         Public Shared Sub SetToolTip(ByVal element As DependencyObject, ByVal value As Object)
             element.Attached("ToolTip") = value

@@ -111,9 +111,6 @@ Namespace System.Windows
             Dim n = Numbers.Parse(text)
             Return New Rect(n(0), n(1), n(2), n(3))
         End Function
-        Public Overrides Function ToString() As String
-            Return String.Format(CultureInfo.InvariantCulture, "{0},{1},{2},{3}", X, Y, Width, Height)
-        End Function
     End Structure
 
     Public Class RoutedEventArgs
@@ -141,6 +138,12 @@ Namespace System.Windows
                 Return Deployment.Current.Dispatcher
             End Get
         End Property
+
+        Friend Function GetAttached(ByVal name As String) As Object
+            Dim value As Object = Nothing
+            Attached.TryGetValue(name, value)
+            Return value
+        End Function
 
         Public Function GetBindingExpression(ByVal dp As DependencyProperty) As BindingExpression
             Dim expression As BindingExpression = Nothing
