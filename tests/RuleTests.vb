@@ -68,7 +68,13 @@ Public Class RuleTests
         Assert.Equal({"seven", "nine"}, entries.Select(Function(e) CStr(e.Header)))
         Assert.Equal({True, False}, entries.Select(Function(e) e.IsExpanded))
         data.AddIdentifyEntry(layer, NewRecord("7", "a", "1"), "chart", New ChartSettings())
-        Assert.Equal({"nine", "chart"}, data.toolIdentify.Children.Cast(Of Expander)().Select(Function(e) CStr(e.Header)))
+        data.AddIdentifyEntry(layer, NewRecord("7", "a", "1"), "chart", New ChartSettings())
+        Assert.Equal({"chart"}, data.toolIdentify.Children.Cast(Of Expander)().Select(Function(e) CStr(e.Header)))
+        data.AddIdentifyEntry(layer, NewRecord("9", "a", "2"), "chart nine", New ChartSettings())
+        data.AddIdentifyEntry(layer, NewRecord("7", "a", "1"), "seven", Nothing)
+        data.AddIdentifyEntry(layer, NewRecord("7", "a", "1"), "seven", Nothing)
+        Dim entry = DirectCast(data.toolIdentify.Children.Single(), Expander)
+        Assert.True(entry.IsExpanded)
     End Sub
 
     <Fact> Sub LayerLoadedWithoutLegendIsSkipped()

@@ -46,7 +46,7 @@ Partial Public Class DataContainer
             '' standard identify
 
             Dim tabRef As IdentifyTabEntry = Nothing
-            For Each _panEl As UIElement In Me.toolIdentify.Children
+            For Each _panEl As UIElement In Me.toolIdentify.Children.ToList()
                 If _panEl.GetType().Equals(_expGenEntry.GetType()) Then
                     Dim _expGen As Expander = DirectCast(_panEl, Expander)
                     If _expGen.IsExpanded Then
@@ -62,12 +62,9 @@ Partial Public Class DataContainer
                             bolAlreadyExists = True
                         End If
                     Else
+                        ' The loop runs over a copy of Children, so every Expander whose content
+                        ' is not a tab entry, such as a chart entry or a loading placeholder, is removed.
                         Me.toolIdentify.Children.Remove(_expGen)
-                        ' Exit For is required because removing from Children while it is
-                        ' enumerated would break the For Each. So each call removes only the first
-                        ' Expander whose content is not a tab entry, such as a chart entry or a
-                        ' loading placeholder.
-                        Exit For
                     End If
                 End If
             Next
@@ -102,7 +99,7 @@ Partial Public Class DataContainer
             _expGenEntry.IsExpanded = True
         Else
             Dim chartRef As IdentifyChartEntry = Nothing
-            For Each _panEl As UIElement In Me.toolIdentify.Children
+            For Each _panEl As UIElement In Me.toolIdentify.Children.ToList()
                 If _panEl.GetType().Equals(_expGenEntry.GetType()) Then
                     Dim _expGen As Expander = DirectCast(_panEl, Expander)
                     If _expGen.IsExpanded Then
@@ -116,11 +113,9 @@ Partial Public Class DataContainer
                             bolAlreadyExists = True
                         End If
                     Else
-                        ' This mirrors the tab branch, but here the first tab entry or placeholder
-                        ' found is removed. Switching between table and chart identify therefore
-                        ' replaces one old entry per call.
+                        ' This mirrors the tab branch: every tab entry or placeholder is removed.
+                        ' Switching between table and chart identify therefore replaces all old entries.
                         Me.toolIdentify.Children.Remove(_expGen)
-                        Exit For
                     End If
                 End If
             Next
