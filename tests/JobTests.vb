@@ -9,22 +9,22 @@ Imports albefen.Silverlight.Client.Toolkit
 Imports albefen.Silverlight.Controls
 Imports Xunit
 
-''' <summary>One test a job (J1-J18 of the design).</summary>
+''' <summary>One test a job.</summary>
 Public Class JobTests
-    <Fact> Sub J01_StartsInGerman()
+    <Fact> Sub StartsInGerman()
         Dim host = StartApp("de")
         Assert.IsType(Of albefen.Silverlight.MainPage)(host.Root)
         Assert.Equal("Legende", CStr(DirectCast(host.Find("tbiLegend"), TabItem).Header))
         Assert.Equal("Verschieben", CStr(ToolTipService.GetToolTip(host.Find("btnPan"))))
     End Sub
 
-    <Fact> Sub J02_ReportsUnhandledErrorToThePage()
+    <Fact> Sub ReportsUnhandledErrorToThePage()
         Dim host = StartApp()
         host.Deliver(Sub() Throw New InvalidOperationException("broken ""map"""))
         Assert.StartsWith("eval throw new Error(""Unhandled Error in Silverlight 2 Application broken 'map'", host.BrowserLines.Last())
     End Sub
 
-    <Fact> Sub J03_ToolsAreExclusiveAndMeasureRestoresTheLastOne()
+    <Fact> Sub ToolsAreExclusiveAndMeasureRestoresTheLastOne()
         Dim host = StartApp()
         host.Click("btnZoomIn")
         host.Click("btnIdentify")
@@ -36,7 +36,7 @@ Public Class JobTests
         Assert.False(DirectCast(host.Find("btnMeasure"), ToggleButton).IsChecked)
     End Sub
 
-    <Fact> Sub J04_FullExtent()
+    <Fact> Sub FullExtent()
         Dim host = StartApp()
         Map(host).Extent = New Rect(10, 10, 20, 20)
         host.Click("btnFullExtent")
@@ -45,7 +45,7 @@ Public Class JobTests
         Assert.Equal(New Rect(10, 10, 20, 20), Map(host).Extent)
     End Sub
 
-    <Fact> Sub J05_PreviousAndNextExtent()
+    <Fact> Sub PreviousAndNextExtent()
         Dim host = StartApp()
         Dim full = Map(host).Extent
         host.Deliver(Sub() Map(host).Extent = New Rect(10, 10, 20, 20))
@@ -57,20 +57,20 @@ Public Class JobTests
         Assert.Equal(New Rect(10, 10, 20, 20), Map(host).Extent)
     End Sub
 
-    <Fact> Sub J06_Print()
+    <Fact> Sub Print()
         Dim host = StartApp()
         host.Click("btnPrint")
         Assert.Equal({"invoke print("""")"}, host.BrowserLines)
     End Sub
 
-    <Fact> Sub J07_HelpBesideThePage()
+    <Fact> Sub HelpBesideThePage()
         Dim host = StartApp()
         host.Click("btnHelp")
         Assert.Equal({"popup http://maps.example/viewer/help.html MappetizerHelp 475x546"}, host.BrowserLines)
         Assert.True(IO.File.Exists(IO.Path.Combine(AppContext.BaseDirectory, "help.html")))
     End Sub
 
-    <Fact> Sub J08_FullScreenToggles()
+    <Fact> Sub FullScreenToggles()
         Dim host = StartApp()
         host.Click("btnFullScreen")
         Assert.True(Application.Current.Host.Content.IsFullScreen)
@@ -78,7 +78,7 @@ Public Class JobTests
         Assert.False(Application.Current.Host.Content.IsFullScreen)
     End Sub
 
-    <Fact> Sub J09_ToolbarSetUp()
+    <Fact> Sub ToolbarSetUp()
         Dim host = StartApp()
         Dim toolbar As New Toolbar()
         toolbar.SetVisibility("INFO", False)
@@ -90,7 +90,7 @@ Public Class JobTests
         Assert.Null(toolbar.Extents)
     End Sub
 
-    <Fact> Sub J10_MapScaleTypedAndEntered()
+    <Fact> Sub MapScaleTypedAndEntered()
         Dim host = StartApp()
         host.Type("txtMapScale", "25000x")
         Assert.Equal("25000", DirectCast(host.Find("txtMapScale"), TextBox).Text)
@@ -98,13 +98,13 @@ Public Class JobTests
         Assert.Equal(25000, Map(host).MapScale, 6)
     End Sub
 
-    <Fact> Sub J11_CoordinatesUnderTheMouse()
+    <Fact> Sub CoordinatesUnderTheMouse()
         Dim host = StartApp()
         host.Move("uisMap", 0, 0)
         Assert.Equal(String.Format("{0:N} : {1:N}", 0, 100000), DirectCast(host.Find("toolCoords"), TextBox).Text)
     End Sub
 
-    <Fact> Sub J12_MeasuresClickedPoints()
+    <Fact> Sub MeasuresClickedPoints()
         Dim host = StartApp()
         host.Click("btnMeasure")
         host.Click("uisMap", 0, 0)
@@ -114,7 +114,7 @@ Public Class JobTests
         Assert.Contains(DirectCast(host.Find("toolMeasure").Parent, Grid).Children, Function(e) TypeOf e Is StackPanel AndAlso DirectCast(DirectCast(e, StackPanel).Children(1), TextBlock).Text = "m")
     End Sub
 
-    <Fact> Sub J13_LegendEntryEnabledWhenLayerLoaded()
+    <Fact> Sub LegendEntryEnabledWhenLayerLoaded()
         Dim host = StartApp()
         Map(host).Children.Add(NewLayer())
         Container(host).LayerIsLoaded("roads", True)
@@ -122,7 +122,7 @@ Public Class JobTests
         Assert.True(DirectCast(legend.Children.Single(), Control).IsEnabled)
     End Sub
 
-    <Fact> Sub J14_IdentifyEntryAsGrid()
+    <Fact> Sub IdentifyEntryAsGrid()
         Dim host = StartApp()
         Dim layer = NewLayer()
         Dim record = NewRecord("7", "name", "Main St")
@@ -139,7 +139,7 @@ Public Class JobTests
         Assert.Equal("navigate http://roads.example/7 _blank", host.BrowserLines.Last())
     End Sub
 
-    <Fact> Sub J15_IdentifyEntryAsChart()
+    <Fact> Sub IdentifyEntryAsChart()
         Dim host = StartApp()
         Dim settings As New ChartSettings With {.FieldNames = New List(Of String) From {"pop", "area"}, .TitleFieldName = "name", .XAxisText = "field", .YAxisText = "count"}
         Container(host).AddIdentifyEntry(NewLayer(), NewRecord("7", "name", "Town", "pop", "100", "area", "5.5", "code", "9"), "Town", settings)
@@ -149,19 +149,19 @@ Public Class JobTests
         Assert.Equal({"field", "count"}, chart.Axes.Cast(Of Axis).Select(Function(a) a.Title))
     End Sub
 
-    <Fact> Sub J16_GetIdentifyEntryAddsNothing()
+    <Fact> Sub GetIdentifyEntryAddsNothing()
         Dim host = StartApp()
         Assert.IsType(Of IdentifyTabEntry)(Container(host).GetIdentifyEntry(NewLayer(), NewRecord("7", "a", "1"), "x", Nothing))
         Assert.IsType(Of IdentifyChartEntry)(Container(host).GetIdentifyEntry(NewLayer(), NewRecord("7", "a", "1"), "x", New ChartSettings()))
         Assert.Empty(Container(host).toolIdentify.Children)
     End Sub
 
-    <Fact> Sub J17_InfoTabIsTheToolsPanel()
+    <Fact> Sub InfoTabIsTheToolsPanel()
         Dim host = StartApp()
         Assert.Same(host.Find("toolMapDisplay"), Container(host).GetInfoTab)
     End Sub
 
-    <Fact> Sub J18_AttributeTableInAWindow()
+    <Fact> Sub AttributeTableInAWindow()
         StartApp()
         Dim layer = NewLayer()
         layer.Children.Add(New TextBlock With {.Name = "roadsrec10"})
