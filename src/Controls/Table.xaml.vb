@@ -36,7 +36,7 @@ Partial Public Class Table
 
             '' now flash the selected record in the map
             '' therefore we need to prepare the divName of the corresponding feature
-            Dim _strDivID As String = [String].Format("{0}rec{1}", DirectCast(Me._objLayer, System.Windows.FrameworkElement).Name, _strID)
+            Dim _strDivID As String = [String].Format("{0}rec{1}", Me._objLayer.Name, _strID)
 
             ' The div ID joins the layer element's name, "rec" and the record id: layer "roads"
             ' and id 17 give "roadsrec17".
@@ -102,7 +102,7 @@ Partial Public Class Table
             d("id") = record.Number.ToString()
             '' populate the values to display, excluding the Number
             Dim _lstValues As List(Of String) = record.ValuesAsString
-            For index = 0 To _lstValues.Count - 1 Step 1
+            For index = 0 To _lstValues.Count - 1
                 ' Keys follow the value position: values {"A","B"} give f0 = "A" and f1 = "B".
                 d("f" & index) = _lstValues(index)
             Next
