@@ -9,7 +9,7 @@ Namespace Controls
 Partial Public Class IdentifyChartEntry
     Inherits UserControl
 
-    Private Const _cnstDataGridName As String = "chrtAttributes"
+    Private Const _cnstChartName As String = "chrtAttributes"
 
     Private _objDataChart As Chart
     Private _objChartSettings As Helpers.ChartSettings
@@ -21,7 +21,7 @@ Partial Public Class IdentifyChartEntry
         _objChartSettings = inChartSettings
         _strRecID = inRecord.RecID
         _objFLayer = inLayer
-        _objDataChart = Me.FindName(_cnstDataGridName)
+        _objDataChart = Me.FindName(_cnstChartName)
         Me.DataContext = inRecord
 
         BindIdentifyData(inRecord.Attributes)
