@@ -76,10 +76,10 @@ Partial Public Class IdentifyTabEntry
 
 		objImage = inRecord.Image
 		If Not objImage Is Nothing Then
-			Dim relUri As Uri = Helpers.IOHelper.RelToAbsURI("../" & objImage.ImagePath)
+			Dim absUri As Uri = Helpers.IOHelper.RelToAbsURI("../" & objImage.ImagePath)
 
 			With Me.imgAttr
-				.Source = New System.Windows.Media.Imaging.BitmapImage(relUri)
+				.Source = New System.Windows.Media.Imaging.BitmapImage(absUri)
 				.Margin = New Thickness(0, 0, 0, 5)
 				.Width = objImage.Width
 				.Height = objImage.Height
